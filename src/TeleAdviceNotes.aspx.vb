@@ -478,6 +478,7 @@ Partial Class EMR_TeleAdviceNotes
             End If
 
             divPrintData.InnerHtml = _FileData
+            btnPrint.Visible = True
         Catch ex As Exception
             _genFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " +
                   ex.Message + " Exception Path : " + System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
