@@ -636,8 +636,8 @@ Partial Class EMR_TeleAdviceNotes
         If ValidatePage() AndAlso SaveTeleAdvice() Then
             _genFun.RunScript(Me, "ShowError('Info','Data Saved')", False)
             LoadPatientPrescAndPreviousAdvice()
-            LoadPageInfo()
             CallPrintData()
+            LoadPageInfo()
         End If
     End Sub
 
