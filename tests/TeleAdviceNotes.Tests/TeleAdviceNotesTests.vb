@@ -34,6 +34,15 @@ Public Class TeleAdviceNotesTests
         Return Between(html, "id=""divPreviousAdviceList""", "<div class=""ButtonBar"">")
     End Function
 
+    Private Shared Sub AssertInOrder(ByVal text As String, ByVal ParamArray parts() As String)
+        Dim position As Integer = -1
+        For Each part As String In parts
+            Dim found As Integer = text.IndexOf(part)
+            Assert.True(found > position, part & " is not next in " & text)
+            position = found
+        Next
+    End Sub
+
     <Fact>
     Public Sub OpensThePatientForASignedInDoctor()
         Dim response = _client.GetPage("?Pt_No=TP1&DoCode=TD1")
@@ -73,10 +82,7 @@ Public Class TeleAdviceNotesTests
     Public Sub ListsPreviousAdviceOfTheDepartmentOrAll()
         _client.SignIn("TD1")
         Dim list As String = AdviceList(_client.Open("?Pt_No=TP1&DoCode=TD1"))
-        Dim teleAdvice As Integer = list.IndexOf("01/03/2026 <span style='display:none'>09:30 AM</span> (Tele Advice)")
-        Dim prescription As Integer = list.IndexOf("10/01/2026 (Prescription)")
-        Assert.InRange(teleAdvice, 0, prescription)
-        Assert.InRange(list.IndexOf("10/01/2026 (Other Advice)"), prescription, Integer.MaxValue)
+        AssertInOrder(list, "01/03/2026 <span style='display:none'>09:30 AM</span> (Tele Advice)", "10/01/2026 (Prescription)", "10/01/2026 (Other Advice)")
         Assert.Contains(">Earlier tele advice<", list)
         Assert.Contains(">2 Tablet</br>1 Tablet</br></td>", list)
         Assert.Contains(">1-0-1 3  D</br>1-0-0  4  W</br></td>", list)
@@ -85,7 +91,7 @@ Public Class TeleAdviceNotesTests
         Assert.DoesNotContain("Dr. Test Doctor One, Test Medicine", list)
 
         list = AdviceList(_client.PostBack("btnFillPtDetl", "chkDeptWise", "on"))
-        Assert.InRange(list.IndexOf("10/02/2026 (Prescription)"), teleAdvice, list.IndexOf("10/01/2026 (Prescription)"))
+        AssertInOrder(list, "(Tele Advice)", "10/02/2026 (Prescription)", "10/02/2026 (Other Advice)", "10/01/2026 (Prescription)")
         Assert.Contains(">Dr. Test Doctor Two, Test Surgery<", list)
         Assert.Contains(">Surgery advice<", list)
         Assert.Contains(">Dr. Test Doctor One, Test Medicine<", list)
@@ -133,7 +139,8 @@ Public Class TeleAdviceNotesTests
     Public Sub FillsThePrintTemplateAfterASave()
         _client.SignIn("TD1")
         _client.Open("?Pt_No=TP1&DoCode=TD1")
-        Dim delta As String = Save("Steam inhalation twice a day", NowText)
+        Dim callDate As String = DateTime.Now.AddMinutes(-30).ToString("dd/MM/yyyy hh:mm tt", CultureInfo.InvariantCulture)
+        Dim delta As String = Save("Steam inhalation twice a day", callDate)
 
         Dim print As String = Between(delta, "id=""divPrintData""", "|hiddenField|")
         Assert.Contains(CStr(TestDatabase.Scalar("SELECT HOSPITAL_NAME FROM HOSPITAL_SETTINGS LIMIT 1")), print)
@@ -142,7 +149,7 @@ Public Class TeleAdviceNotesTests
         Assert.Contains(">Test Doctor One<", print)
         Assert.Contains("Department of Test Medicine", print)
         Assert.Contains(">Steam inhalation twice a day<", print)
-        Assert.Contains("</b> " & NowText & "<", print)
+        Assert.Contains("<b>Call date:</b> " & callDate & "<", print)
         Assert.DoesNotContain("[", print)
         Assert.Contains("id=""btnPrint""", delta)
     End Sub
