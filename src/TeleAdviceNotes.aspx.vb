@@ -49,7 +49,7 @@ Partial Class EMR_TeleAdviceNotes
                 End If
                 patientName = patientName + " " & dtPatient.Rows(0)("PTC_PTNAME")
 
-                divLbl_PatientName.InnerHtml = "<div style='max-width: 200px;white-space: nowrap;overflow: hidden;text-overflow: ellipsis;' title='" + patientName + "'>" + patientName + "</div>"
+                divLbl_PatientName.InnerHtml = "<div style='max-width: 200px;white-space: nowrap;overflow: hidden;text-overflow: ellipsis;' title='" + HttpUtility.HtmlEncode(patientName) + "'>" + HttpUtility.HtmlEncode(patientName) + "</div>"
 
                 If IsDBNull(dtPatient.Rows(0)("PTC_SEX")) = False Or IsDBNull(dtPatient.Rows(0)("PtAge")) = False Then
                     divLbl_PatientName.InnerHtml = divLbl_PatientName.InnerHtml + "<span style='color: #3949AB;'>"
@@ -499,7 +499,7 @@ Partial Class EMR_TeleAdviceNotes
 
             If dtPatient.Rows.Count > 0 Then
                 _FileData = _FileData.Replace("[PatientID]", dtPatient.Rows(0)("PT_NO"))
-                _FileData = _FileData.Replace("[PatientName]", StrConv(dtPatient.Rows(0)("PTC_TITLE").ToString.Replace(".", "") + ". " & dtPatient.Rows(0)("PTC_PTNAME"), vbProperCase))
+                _FileData = _FileData.Replace("[PatientName]", HttpUtility.HtmlEncode(StrConv(dtPatient.Rows(0)("PTC_TITLE").ToString.Replace(".", "") + ". " & dtPatient.Rows(0)("PTC_PTNAME"), vbProperCase)))
 
                 If (IsDBNull(dtPatient.Rows(0)("PTC_LOADD1")) = False) And (IsDBNull(dtPatient.Rows(0)("PTC_LOADD2")) = False) Then
                     _FileData = _FileData.Replace("[Address1]", dtPatient.Rows(0)("PTC_LOADD1").ToString() + "," + dtPatient.Rows(0)("PTC_LOADD2").ToString())

@@ -57,6 +57,9 @@ Public Class TeleAdviceNotesTests
         Assert.Contains(">" & DateTime.Today.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture) & "<", html)
         Assert.Matches("class=""Mandatory ClassOnPrint"" value=""" & DateTime.Today.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture) & " \d\d:\d\d [AP]M""", html)
         Assert.DoesNotContain("id=""btnPrint""", html)
+
+        TestDatabase.Scalar("UPDATE PATIENT SET PTC_PTNAME = 'Test O''Patient' WHERE PT_NO = 'TP1'")
+        Assert.Contains(" title='Mr. Test O&#39;Patient'>Mr. Test O&#39;Patient</div>", _client.Open("?Pt_No=TP1&DoCode=TD1"))
     End Sub
 
     <Fact>
