@@ -276,7 +276,7 @@ Partial Class EMR_TeleAdviceNotes
                         objOtherAdv.DeptName = dr("DeptName")
                         objOtherAdv.DeptCode = dr("DeptCode")
                     End If
-                    objOtherAdv.StrAdvice = dr("otheradv")
+                    objOtherAdv.StrAdvice = HttpUtility.HtmlEncode(CStr(dr("otheradv")))
                     objOtherAdv.AdvType = "A"
                     idx4 = idx4 + 1
                     _PrevAdviceList.Add(objOtherAdv)

@@ -90,6 +90,7 @@ Public Class TeleAdviceNotesTests
         Assert.Contains(">2 Tablet</br>1 Tablet</br></td>", list)
         Assert.Contains(">1-0-1 3  D</br>1-0-0  4  W</br></td>", list)
         Assert.Contains(">2<span style='color:red;text-align:right;font-weight:bold;'> E </span></td>", list)
+        Assert.Contains(">Keep BP &lt;140/90<", list)
         Assert.DoesNotContain("10/02/2026", list)
         Assert.DoesNotContain("Dr. Test Doctor One, Test Medicine", list)
 

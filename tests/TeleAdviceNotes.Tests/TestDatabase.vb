@@ -44,7 +44,7 @@ Public Module TestDatabase
                 ('TD2', 'Test Doctor Two', 'Dr.', 'MS', 'Surgery', 'TDB');
             INSERT INTO PATIENT (PT_NO, PTC_TITLE, PTC_PTNAME, PTC_SEX, PTD_DOB, PTC_EMAIL, PTC_MOBILE)
                 VALUES ('TP1', 'Mr.', 'Test Patient', 'M', '1990-01-01', 'test.patient@mail.example', '9811100000');
-            INSERT INTO OPVISIT VALUES ('TV1', 'TP1', 'TD1', '2026-01-10 10:00', 'Medicine advice'),
+            INSERT INTO OPVISIT VALUES ('TV1', 'TP1', 'TD1', '2026-01-10 10:00', 'Keep BP <140/90'),
                 ('TV2', 'TP1', 'TD2', '2026-02-10 10:00', 'Surgery advice');
             INSERT INTO OPPRESCRIPTION (OPN_KEY, SLNO, ITEM_CODE, EXT_MED_CODE, EXTERNAL_MEDICINE, GENERIC_NAME, MEDICINE_NAME,
                     UOM, DOSAGE, FREQUENCY, PERIOD, PERIOD_TYPE, MULTIPLE_FREQ)
