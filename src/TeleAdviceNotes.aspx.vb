@@ -161,7 +161,7 @@ Partial Class EMR_TeleAdviceNotes
                                 Dosage = 0
                             End If
                             sb.AppendLine("<td class='TableData'>" + CStr(slNO) &
-                                             IIf(drMed("ExternalMedicine") = "Y", "<span style='color:red;text-align:right;font-weight:bold;'> E </span>", "") & "</td>")
+                                             IIf(IsDBNull(drMed("ExternalMedicine")) = False AndAlso drMed("ExternalMedicine") = "Y", "<span style='color:red;text-align:right;font-weight:bold;'> E </span>", "") & "</td>")
                             sb.AppendLine("<td class='TableData'>" + StrConv(drMed("GenericName"), vbProperCase) + " (" + StrConv(drMed("MedicineName"), vbProperCase) + ")</td>")
                             If IsDBNull(drMed("MultipleFreq")) = False AndAlso drMed("MultipleFreq") = "true" Then
                                 Dim colDrTeleList() As DataRow

@@ -98,6 +98,7 @@ Public Class TeleAdviceNotesTests
         AssertInOrder(list, "(Tele Advice)", "10/02/2026 (Prescription)", "10/02/2026 (Other Advice)", "10/01/2026 (Prescription)")
         Assert.Contains(">Dr. Test Doctor Two, Test Surgery<", list)
         Assert.Contains(">Surgery advice<", list)
+        Assert.Contains(">Ibuprofen (Brufen 400)<", list)
         Assert.Contains(">Dr. Test Doctor One, Test Medicine<", list)
     End Sub
 

@@ -50,7 +50,7 @@ Public Module TestDatabase
                     UOM, DOSAGE, FREQUENCY, PERIOD, PERIOD_TYPE, MULTIPLE_FREQ)
                 VALUES ('TV1', 1, 'TI1', NULL, 'N', 'PREDNISOLONE', 'PRED 10', 'TABLET', 0, NULL, NULL, NULL, true),
                 ('TV1', 2, NULL, 'TE1', 'Y', 'ZINC', 'ZINCOVIT', 'TABLET', 1, '0-0-1', 10, 'Days', false),
-                ('TV2', 1, 'TI2', NULL, 'N', 'IBUPROFEN', 'BRUFEN 400', 'TABLET', 1, '1-0-1', 3, 'Days', false);
+                ('TV2', 1, 'TI2', NULL, NULL, 'IBUPROFEN', 'BRUFEN 400', 'TABLET', 1, '1-0-1', 3, 'Days', false);
             INSERT INTO OPMULTIDOSAGE (OPN_KEY, SLNO, ITEM_CODE, DOSE, FREQUENCY, PERIOD, PERIOD_TYPE)
                 VALUES ('TV1', 1, 'TI1', 2, '1-0-1', 3, 'Days'), ('TV1', 2, 'TI1', 1, '1-0-0', 4, 'Weeks');
             INSERT INTO OPMEDICINE_ENTRY (PT_NO, DOCODE, ADV_TYPE, MED_DESC, CALL_DATE, ENT_DATE)
