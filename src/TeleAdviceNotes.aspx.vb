@@ -511,7 +511,7 @@ Partial Class EMR_TeleAdviceNotes
                 Else
                     _FileData = _FileData.Replace("[Address2]", dtPatient.Rows(0)("PTC_LOADD3").ToString() + dtPatient.Rows(0)("PTC_LOADD4").ToString())
                 End If
-                _FileData = _FileData.Replace("[Sex]", GetGender(dtPatient.Rows(0)("PTC_SEX")))
+                _FileData = _FileData.Replace("[Sex]", If(IsDBNull(dtPatient.Rows(0)("PTC_SEX")), "", GetGender(dtPatient.Rows(0)("PTC_SEX"))))
                 _FileData = _FileData.Replace("[Age]", dtPatient.Rows(0)("PtAge").ToString())
                 Dim DOB As String
                 If IsDBNull(dtPatient.Rows(0)("PTD_DOB")) = True Then
