@@ -31,78 +31,64 @@ Namespace ASP
 
         Protected Overrides ReadOnly Property SupportAutoEvents As Boolean
             Get
-                Dim result As Boolean = False
-                Return result
+                Return False
             End Get
         End Property
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control3() As HtmlTitle
-            Dim result As HtmlTitle
             Dim ctrl As HtmlTitle = New HtmlTitle()
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl("Tele Advice Notes"))
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control4() As HtmlLink
-            Dim result As HtmlLink
             Dim ctrl As HtmlLink = New HtmlLink()
             ctrl.Href = "../jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css"
             CType(ctrl, IAttributeAccessor).SetAttribute("rel", "stylesheet")
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control5() As HtmlLink
-            Dim result As HtmlLink
             Dim ctrl As HtmlLink = New HtmlLink()
             ctrl.Href = "../css/NSStyle.css"
             CType(ctrl, IAttributeAccessor).SetAttribute("rel", "stylesheet")
             CType(ctrl, IAttributeAccessor).SetAttribute("type", "text/css")
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control6() As HtmlLink
-            Dim result As HtmlLink
             Dim ctrl As HtmlLink = New HtmlLink()
             ctrl.Href = "../css/EMRStyle.css"
             CType(ctrl, IAttributeAccessor).SetAttribute("rel", "stylesheet")
             CType(ctrl, IAttributeAccessor).SetAttribute("type", "text/css")
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control7() As HtmlLink
-            Dim result As HtmlLink
             Dim ctrl As HtmlLink = New HtmlLink()
             ctrl.Href = "../css/EMRPatientRecord.css"
             CType(ctrl, IAttributeAccessor).SetAttribute("rel", "stylesheet")
             CType(ctrl, IAttributeAccessor).SetAttribute("type", "text/css")
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control8() As HtmlLink
-            Dim result As HtmlLink
             Dim ctrl As HtmlLink = New HtmlLink()
             ctrl.Href = "../CSS/jquery.datetimepicker.css"
             CType(ctrl, IAttributeAccessor).SetAttribute("rel", "stylesheet")
             CType(ctrl, IAttributeAccessor).SetAttribute("type", "text/css")
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control2() As HtmlHead
-            Dim result As HtmlHead
             Dim headControl As HtmlHead = New HtmlHead("head")
             Dim titleControl As HtmlTitle = __BuildControl__control3()
             Dim jqueryUiLink, nsStyleLink, emrStyleLink, patientRecordLink, dateTimePickerLink As HtmlLink
@@ -119,8 +105,7 @@ Namespace ASP
             dateTimePickerLink = __BuildControl__control8()
             parser.AddParsedSubObject(dateTimePickerLink)
             headControl.SetRenderMethodDelegate(New RenderMethod(AddressOf __Render__control2))
-            result = headControl
-            Return result
+            Return headControl
         End Function
 
         Private Sub __Render__control2(__w As HtmlTextWriter, parameterContainer As Control)
@@ -137,12 +122,10 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlScriptManager1() As ScriptManager
-            Dim result As ScriptManager
             Dim ctrl As ScriptManager = New ScriptManager()
             ScriptManager1 = ctrl
             ctrl.ID = "ScriptManager1"
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
@@ -153,31 +136,26 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlUpdateProgress1() As UpdateProgress
-            Dim result As UpdateProgress
             Dim ctrl As UpdateProgress = New UpdateProgress()
             UpdateProgress1 = ctrl
             ctrl.ProgressTemplate = New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf __BuildControl__control9))
             ctrl.ID = "UpdateProgress1"
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlbtnFillPtDetl() As HtmlInputButton
-            Dim result As HtmlInputButton
             Dim ctrl As HtmlInputButton = New HtmlInputButton()
             btnFillPtDetl = ctrl
             ctrl.TemplateControl = Me
             CType(ctrl, IAttributeAccessor).SetAttribute("type", "button")
             ctrl.ID = "btnFillPtDetl"
             CType(ctrl, IAttributeAccessor).SetAttribute("style", "display: none")
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControldivImg() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim ctrl As HtmlGenericControl = New HtmlGenericControl("div")
             divImg = ctrl
             ctrl.TemplateControl = Me
@@ -186,48 +164,40 @@ Namespace ASP
             CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 5%; height: 80px;" & vbCrLf & "                                    position: fixed; left: 43.6%;")
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                "))
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControltxtPtNo() As HtmlInputText
-            Dim result As HtmlInputText
             Dim ctrl As HtmlInputText = New HtmlInputText()
             txtPtNo = ctrl
             CType(ctrl, IAttributeAccessor).SetAttribute("type", "text")
             ctrl.ID = "txtPtNo"
             CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 95%;")
             CType(ctrl, IAttributeAccessor).SetAttribute("class", "Mandatory clsDictList ClassOnPrint")
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlhdnPtNo() As HtmlInputHidden
-            Dim result As HtmlInputHidden
             Dim ctrl As HtmlInputHidden = New HtmlInputHidden()
             hdnPtNo = ctrl
             CType(ctrl, IAttributeAccessor).SetAttribute("type", "hidden")
             ctrl.ID = "hdnPtNo"
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlhdnPtCardListIndex() As HtmlInputHidden
-            Dim result As HtmlInputHidden
             Dim ctrl As HtmlInputHidden = New HtmlInputHidden()
             hdnPtCardListIndex = ctrl
             CType(ctrl, IAttributeAccessor).SetAttribute("type", "hidden")
             ctrl.ID = "hdnPtCardListIndex"
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControldivpatientId() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim ctrl As HtmlGenericControl = New HtmlGenericControl("div")
             divpatientId = ctrl
             ctrl.TemplateControl = Me
@@ -247,13 +217,11 @@ Namespace ASP
             cardListIndexField = __BuildControlhdnPtCardListIndex()
             parser.AddParsedSubObject(cardListIndexField)
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                    "))
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControldivPresentDate() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim ctrl As HtmlGenericControl = New HtmlGenericControl("div")
             divPresentDate = ctrl
             ctrl.TemplateControl = Me
@@ -262,13 +230,11 @@ Namespace ASP
             CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 58%;margin-left: 2px;")
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                    "))
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControltxtCallDate() As HtmlInputText
-            Dim result As HtmlInputText
             Dim ctrl As HtmlInputText = New HtmlInputText()
             txtCallDate = ctrl
             ctrl.TemplateControl = Me
@@ -276,25 +242,21 @@ Namespace ASP
             ctrl.ID = "txtCallDate"
             CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 95%;")
             CType(ctrl, IAttributeAccessor).SetAttribute("class", "Mandatory ClassOnPrint")
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlhdnSavedCallDate() As HtmlInputHidden
-            Dim result As HtmlInputHidden
             Dim ctrl As HtmlInputHidden = New HtmlInputHidden()
             hdnSavedCallDate = ctrl
             ctrl.TemplateControl = Me
             CType(ctrl, IAttributeAccessor).SetAttribute("type", "hidden")
             ctrl.ID = "hdnSavedCallDate"
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControldivLbl_PatientName() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim ctrl As HtmlGenericControl = New HtmlGenericControl("div")
             divLbl_PatientName = ctrl
             ctrl.TemplateControl = Me
@@ -303,13 +265,11 @@ Namespace ASP
             CType(ctrl, IAttributeAccessor).SetAttribute("style", "height: 28px;")
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                    "))
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControldivLbl_Email() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim ctrl As HtmlGenericControl = New HtmlGenericControl("div")
             divLbl_Email = ctrl
             ctrl.TemplateControl = Me
@@ -317,13 +277,11 @@ Namespace ASP
             CType(ctrl, IAttributeAccessor).SetAttribute("class", "bedshift_popup_txt2")
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                    "))
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControldivLbl_Mobile() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim ctrl As HtmlGenericControl = New HtmlGenericControl("div")
             divLbl_Mobile = ctrl
             ctrl.TemplateControl = Me
@@ -331,50 +289,42 @@ Namespace ASP
             CType(ctrl, IAttributeAccessor).SetAttribute("class", "bedshift_popup_txt2")
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                    "))
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControltxtareaAdvice() As HtmlTextArea
-            Dim result As HtmlTextArea
             Dim ctrl As HtmlTextArea = New HtmlTextArea()
             txtareaAdvice = ctrl
             ctrl.TemplateControl = Me
             CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 98%; height: 285px;resize: none; margin-left: 2px;" & vbCrLf & "                                    margin-top: 2px;")
             ctrl.ID = "txtareaAdvice"
             CType(ctrl, IAttributeAccessor).SetAttribute("maxlength", "500")
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlhdnSavedAdvice() As HtmlInputHidden
-            Dim result As HtmlInputHidden
             Dim ctrl As HtmlInputHidden = New HtmlInputHidden()
             hdnSavedAdvice = ctrl
             ctrl.TemplateControl = Me
             CType(ctrl, IAttributeAccessor).SetAttribute("type", "hidden")
             ctrl.ID = "hdnSavedAdvice"
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlchkDeptWise() As HtmlInputCheckBox
-            Dim result As HtmlInputCheckBox
             Dim ctrl As HtmlInputCheckBox = New HtmlInputCheckBox()
             chkDeptWise = ctrl
             ctrl.TemplateControl = Me
             CType(ctrl, IAttributeAccessor).SetAttribute("type", "checkbox")
             ctrl.ID = "chkDeptWise"
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControldivPreviousAdviceList() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim ctrl As HtmlGenericControl = New HtmlGenericControl("div")
             divPreviousAdviceList = ctrl
             ctrl.TemplateControl = Me
@@ -382,13 +332,11 @@ Namespace ASP
             ctrl.ID = "divPreviousAdviceList"
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                            "))
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlbtnPrint() As HtmlButton
-            Dim result As HtmlButton
             Dim ctrl As HtmlButton = New HtmlButton()
             btnPrint = ctrl
             ctrl.TemplateControl = Me
@@ -398,13 +346,11 @@ Namespace ASP
             CType(ctrl, IAttributeAccessor).SetAttribute("accesskey", "p")
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                        Print [Alt+P]"))
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlbtSave() As Button
-            Dim result As Button
             Dim ctrl As Button = New Button()
             btSave = ctrl
             ctrl.TemplateControl = Me
@@ -414,13 +360,11 @@ Namespace ASP
             ctrl.Text = "Save [Alt+S]"
             CType(ctrl, IAttributeAccessor).SetAttribute("Style", "margin-right: 40px")
             ctrl.UseSubmitBehavior = False
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControldivPrintData() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim ctrl As HtmlGenericControl = New HtmlGenericControl("div")
             divPrintData = ctrl
             ctrl.TemplateControl = Me
@@ -428,8 +372,7 @@ Namespace ASP
             CType(ctrl, IAttributeAccessor).SetAttribute("style", "display: none")
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "            "))
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
@@ -499,18 +442,15 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlUpdatePanel1() As UpdatePanel
-            Dim result As UpdatePanel
             Dim ctrl As UpdatePanel = New UpdatePanel()
             UpdatePanel1 = ctrl
             ctrl.ContentTemplate = New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf __BuildControl__control10))
             ctrl.ID = "UpdatePanel1"
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlform1() As HtmlForm
-            Dim result As HtmlForm
             Dim ctrl As HtmlForm = New HtmlForm()
             form1 = ctrl
             ctrl.ID = "form1"
@@ -528,8 +468,7 @@ Namespace ASP
             panelControl = __BuildControlUpdatePanel1()
             parser.AddParsedSubObject(panelControl)
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    "))
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
@@ -558,8 +497,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Public Overrides Function GetTypeHashCode() As Integer
-            Dim hash As Integer = -905771272
-            Return hash
+            Return -905771272
         End Function
 
         <DebuggerNonUserCode()>
